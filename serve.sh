@@ -7,7 +7,6 @@ cd "$(dirname "$0")"
 PORT=${PORT:-8080}
 ROOT=$PWD/001_TelerikWindowExamplesVB/src
 RUN=$(mktemp -d)
-export MONO_IOMAP=all
 dotnet build TelerikWindow.slnx
 cat > "$RUN/nginx.conf" <<CONF
 daemon off;

@@ -27,7 +27,7 @@ Partial Public Class DefaultVB
 			' view state keeps it on postback.
 			Dim skinsPath As String = Server.MapPath(Singleton.RadControlsDir & "/Window/Skins"), dir, dirName As String
 			For Each dir In System.IO.Directory.GetDirectories(skinsPath)
-				dirName = dir.Substring(dir.LastIndexOf("\")+1)
+				dirName = dir.Substring(dir.LastIndexOf(System.IO.Path.DirectorySeparatorChar)+1)
 				SkinDropDown.Items.Add(New System.Web.UI.WebControls.ListItem(dirName, dirName))
 			Next
 		End If

@@ -50,9 +50,9 @@ Partial Public Class DefaultVB
 		If Not Page.IsPostBack Then
 			Dim skinsPath As String = Server.MapPath(Singleton.RadControlsDir & "/Window/Skins"), dir, dirName As String
 			For Each dir In System.IO.Directory.GetDirectories(skinsPath)
-				' The last path segment is the folder name, e.g. "...\Skins\Default" gives
-				' "Default". This relies on the "\" separator.
-				dirName = dir.Substring(dir.LastIndexOf("\")+1)
+				' The last path segment is the folder name, e.g. ".../Skins/Default" gives
+				' "Default", cut at the platform's directory separator.
+				dirName = dir.Substring(dir.LastIndexOf(System.IO.Path.DirectorySeparatorChar)+1)
 				SkinDropDown.Items.Add(New ListItem(dirName, dirName))
 			Next
 			
@@ -60,7 +60,7 @@ Partial Public Class DefaultVB
 			Dim langDirs() As String = System.IO.Directory.GetDirectories(localizationPath)
 			Dim dirs As String, langKey As String, langText As String
 			For Each dirs In langDirs
-				langKey = dirs.Substring(dirs.LastIndexOf("\")+1)
+				langKey = dirs.Substring(dirs.LastIndexOf(System.IO.Path.DirectorySeparatorChar)+1)
 				langText = GetLangName(langKey)
 				LanguageList.Items.Add(New ListItem(langText, langKey))
 			Next
