@@ -117,7 +117,7 @@ namespace Telerik.WebControls
 		public virtual RadWindow[] ToArray()
 		{
 			RadWindow[] arrType = new RadWindow[] {};
-			return (RadWindow[])(this.InnerList.ToArray(arrType.GetType()));
+			return (RadWindow[])(this.InnerList.ToArray(arrType.GetType().GetElementType()));
 		}
 		public virtual void RemoveRange(int startIndex, int itemCount)
 		{
