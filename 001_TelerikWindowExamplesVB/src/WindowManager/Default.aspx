@@ -6,8 +6,8 @@
 <form id="Form1" runat="server">
 	<rad:RadWindowManager ID="Singleton" Width="350px" Height="220px" runat="server">
 		<Windows>
-			<rad:RadWindow ID="FirstWindow" Title="First window" NavigateUrl="~/DemoEmail/ExampleFiles/john_smith.html" Left="20px" Top="20px" OpenerElementId="OpenFirst" runat="server" />
-			<rad:RadWindow ID="SecondWindow" Title="Second window" NavigateUrl="~/DemoEmail/ExampleFiles/jane_doe.html" Left="400px" Top="20px" OpenerElementId="OpenSecond" runat="server" />
+			<rad:RadWindow ID="FirstWindow" Title="First window" NavigateUrl="~/DemoEmail/ExampleFiles/john_smith.html" Left="20px" Top="360px" OpenerElementId="OpenFirst" runat="server" />
+			<rad:RadWindow ID="SecondWindow" Title="Second window" NavigateUrl="~/DemoEmail/ExampleFiles/jane_doe.html" Left="400px" Top="360px" OpenerElementId="OpenSecond" runat="server" />
 		</Windows>
 	</rad:RadWindowManager>
 	<table>
