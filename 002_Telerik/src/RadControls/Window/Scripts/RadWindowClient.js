@@ -61,6 +61,12 @@ RadWindowManager.prototype = {
 	{
 		var modal = this.Visible().filter(function (w) { return w.Settings.Modal && !w.Minimized; });
 		this.Cover.style.display = modal.length ? "block" : "none";
+		// The cover goes over every window but the last modal one.
+		if (modal.length)
+		{
+			this.Cover.style.zIndex = RadWindowManager.Z++;
+			modal[modal.length - 1].Element.style.zIndex = RadWindowManager.Z++;
+		}
 	},
 	Activate: function (w)
 	{
