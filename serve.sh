@@ -38,6 +38,6 @@ echo "Serving $ROOT on http://localhost:$PORT/"
 if [ $# -eq 0 ]; then
   wait
 else
-  until curl -s -o /dev/null "http://localhost:$PORT/web.config"; do sleep 1; done
+  for i in $(seq 60); do curl -s -o /dev/null "http://localhost:$PORT/web.config" && break; sleep 1; done
   "$@"
 fi
