@@ -208,7 +208,6 @@ function RadWindow(manager, s)
 	el.addEventListener("mousedown", function () { manager.Activate(w); });
 	document.body.appendChild(el);
 	el.style.display = "none";
-	w.Loaded = false;
 }
 
 RadWindow.prototype = {
@@ -228,7 +227,6 @@ RadWindow.prototype = {
 	Load: function (url)
 	{
 		var w = this;
-		w.Loaded = false;
 		if (!w.Settings.ShowContentDuringLoad) w.Frame.style.visibility = "hidden";
 		if (w.Settings.Splash && w.Manager.Templates.Splash && !w.Splash)
 		{
@@ -243,7 +241,6 @@ RadWindow.prototype = {
 	{
 		var w = this;
 		if (!w.Frame.getAttribute("src")) return;
-		w.Loaded = true;
 		w.Frame.style.visibility = "";
 		if (w.Splash) { w.Content.removeChild(w.Splash); w.Splash = null; }
 		w.Statusbar.textContent = w.Settings.NavigateUrl;
