@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using System.Web.UI.WebControls;
 using Telerik.WebControls;
 using Xunit;
 
@@ -53,6 +54,27 @@ public class WindowCollectionTests
 
 		manager.Windows.RemoveRange(0, 2);
 		Assert.Equal(new[] { windows[2] }, manager.Windows.ToArray());
+		Assert.Same(windows[2], Assert.Single(manager.Controls));
+	}
+
+	[Fact]
+	public void InsertRemoveAtAndClearLeaveTheTemplatesLabelInPlace()
+	{
+		RadWindowManager manager = new RadWindowManager();
+		Label templates = new Label();
+		RadWindow first = Window("First"), second = Window("Second"), inserted = Window("Inserted");
+		manager.Windows.Add(first);
+		manager.Windows.Add(second);
+		manager.Controls.AddAt(0, templates);
+
+		manager.Windows.Insert(1, inserted);
+		Assert.Same(inserted, manager.Controls[2]);
+		manager.Windows.RemoveAt(0);
+		Assert.Equal(new[] { inserted, second }, manager.Windows.ToArray());
+		Assert.False(manager.Controls.Contains(first));
+		Assert.Same(templates, manager.Controls[0]);
+		manager.Windows.Clear();
+		Assert.Same(templates, Assert.Single(manager.Controls));
 	}
 }
 

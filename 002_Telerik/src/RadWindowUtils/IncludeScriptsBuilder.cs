@@ -27,7 +27,8 @@ namespace Telerik.RadWindowUtils
         public ArrayList GetJavaScriptFiles()
         {
             ArrayList als = new ArrayList();
-            GetJavaScriptFilesRecursive(_dir, als);
+            if (_dir != null)
+                GetJavaScriptFilesRecursive(_dir, als);
             return als;
         }
 

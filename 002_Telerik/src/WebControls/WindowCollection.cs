@@ -31,7 +31,7 @@ namespace Telerik.WebControls
 		public virtual int Add(RadWindow inputItem)		
 		{
 			// The window is also added as a child control of the manager, so it renders with it;
-			// AddNew, AddRange and RemoveRange change only the list.
+			// AddNew changes only the list.
 			_ParentManager.Controls.Add(inputItem);
 			return List.Add(inputItem);
 		}
@@ -66,9 +66,9 @@ namespace Telerik.WebControls
 		}
 		public virtual void Insert(int insertIndex, RadWindow inputItem)
 		{
-			// This assumes the manager's control index matches the list index, which stops holding
-			// once the templates label has been inserted at 0.
-			_ParentManager.Controls.AddAt(insertIndex, inputItem);
+			// The window goes in among the controls just before the window it is inserted ahead of,
+			// so other controls such as the templates label keep their place.
+			_ParentManager.Controls.AddAt(insertIndex == List.Count ? _ParentManager.Controls.Count : _ParentManager.Controls.IndexOf((Control)List[insertIndex]), inputItem);
 			List.Insert(insertIndex, inputItem);
 		}
 		public virtual void Remove(RadWindow inputItem)
@@ -78,12 +78,13 @@ namespace Telerik.WebControls
 		}
 		public new void RemoveAt(int index)
 		{
-			_ParentManager.Controls.RemoveAt(index);
+			_ParentManager.Controls.Remove((Control)List[index]);
 			List.RemoveAt(index);
 		}
 		public new void Clear()
 		{
-			_ParentManager.Controls.Clear();
+			foreach (RadWindow window in List)
+				_ParentManager.Controls.Remove(window);
 			List.Clear();
 		}
 		public	virtual bool Contains(RadWindow inputItem)
@@ -146,6 +147,7 @@ namespace Telerik.WebControls
 			// item down into that position.
 			for (int index = 0; index < itemCount; index++)
 			{
+				_ParentManager.Controls.Remove((Control)this.List[startIndex]);
 				this.List.RemoveAt(startIndex);
 			}
 		}
@@ -165,7 +167,7 @@ namespace Telerik.WebControls
 
 			for(int index = 0; index < inputItems.Length; index++)
 			{
-				this.List.Add(inputItems[index]);
+				this.Add(inputItems[index]);
 			}	
 		}
 
