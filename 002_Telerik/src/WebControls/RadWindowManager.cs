@@ -744,14 +744,13 @@ namespace Telerik.WebControls
 		{
 			StringBuilder result = new StringBuilder();
 			result.Append("[");
-			// Despite its name, the flag means "an item has already been written"; it puts commas
-			// between items, e.g. "[a,b]". An empty collection gives "[]".
-			bool isFirst = false;
+			// The flag puts commas between items, e.g. "[a,b]". An empty collection gives "[]".
+			bool itemWritten = false;
 			for (int i=0; i < Count; i++) 
 			{
-				if (isFirst) result.Append(",");
+				if (itemWritten) result.Append(",");
 				result.Append(this[i].ToString());
-				isFirst = true;
+				itemWritten = true;
 			}
 			result.Append("]");
 			return result.ToString();
