@@ -416,13 +416,13 @@ namespace Telerik.WebControls
 		{
 			// The splash template is only sent when at least one window asks for it, which keeps
 			// the output smaller otherwise.
-			bool tempSplash = false;
+			bool splashNeeded = false;
 
 			foreach (RadWindow window in Windows)
 			{
 				if (window.Splash)
 				{
-					tempSplash = true;
+					splashNeeded = true;
 					break;
 				}
 			}
@@ -431,7 +431,7 @@ namespace Telerik.WebControls
 			// entry in the other; the splash slot is null in both when no window uses it.
 			ITemplate[] templates = 
 				{
-					tempSplash? this.SplashTemplate: null,
+					splashNeeded? this.SplashTemplate: null,
 					this.MinimizeTemplate,
 					this.AlertTemplate,
 					this.ConfirmTemplate,
@@ -440,7 +440,7 @@ namespace Telerik.WebControls
 
 			string[] templateFileNames = 
 				{
-					tempSplash? "SplashTemplate": null,
+					splashNeeded? "SplashTemplate": null,
 					"MinimizeTemplate",
 					"AlertTemplate",
 					"ConfirmTemplate",
