@@ -343,15 +343,13 @@ namespace Telerik.WebControls
 		/// <summary>
 		/// Creates a render context for showing RadWindow.
 		/// </summary>
-		/// <param name="tempStream"></param>
+		/// <param name="buffer"></param>
 		/// <returns>RadWindow render context</returns>
-		private HtmlTextWriter CreateRenderContext(StringBuilder tempStream)
+		private HtmlTextWriter CreateRenderContext(StringBuilder buffer)
 		{			
 			// The writer appends into the caller's StringBuilder, so the caller reads the rendered
 			// markup from its own builder afterwards.
-			StringWriter writer = new StringWriter(tempStream);
-			HtmlTextWriter output = new HtmlTextWriter(writer);
-			return output;
+			return new HtmlTextWriter(new StringWriter(buffer));
 		}
 		/// <summary>
 		/// Gets the basic path to the RadWindow related skins.

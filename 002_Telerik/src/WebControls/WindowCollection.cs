@@ -117,8 +117,7 @@ namespace Telerik.WebControls
 		}
 		public virtual RadWindow[] ToArray()
 		{
-			RadWindow[] arrType = new RadWindow[] {};
-			return (RadWindow[])(this.InnerList.ToArray(arrType.GetType().GetElementType()));
+			return (RadWindow[])this.InnerList.ToArray(typeof(RadWindow));
 		}
 		public virtual void RemoveRange(int startIndex, int itemCount)
 		{
