@@ -580,10 +580,7 @@ namespace Telerik.WebControls
 		{
 			get
 			{
-				string[] scriptFiles = {
-										   "RadWindowClient.js"									   
-									   };
-				return scriptFiles;
+				return new string[] { CLIENT_SCRIPT_FILE };
 			}
 		}
 		/// <summary>
@@ -604,10 +601,7 @@ namespace Telerik.WebControls
 		{ 
 			get
 			{ 
-				string[] cssFiles = {
-										this.GetBaseSkin() + "Window.css"															
-									   };
-				return cssFiles;
+				return new string[] { this.GetBaseSkin() + this.CssFileName };
 			}				
 		}
 		/// <summary>
