@@ -26,13 +26,13 @@ namespace Telerik.RadWindowUtils
 
         public ArrayList GetJavaScriptFiles()
         {
-            ArrayList als = new ArrayList();
+            ArrayList scripts = new ArrayList();
             if (_dir != null)
-                GetJavaScriptFilesRecursive(_dir, als);
-            return als;
+                GetJavaScriptFilesRecursive(_dir, scripts);
+            return scripts;
         }
 
-        void GetJavaScriptFilesRecursive(string dir, ArrayList alScripts)
+        void GetJavaScriptFilesRecursive(string dir, ArrayList scripts)
         {            
 			// One trailing separator is removed so that Path.GetFileName returns the folder name
 			// rather than an empty string.
@@ -73,14 +73,14 @@ namespace Telerik.RadWindowUtils
                     if (_excludeRootPath && path.StartsWith(_rootPath))
                         path = path.Substring(_rootPath.Length);					
 					
-					alScripts.Add(path);
+					scripts.Add(path);
                 }
 
 			
                 paths = Directory.GetDirectories(dirPath);
 				Array.Sort(paths);	
                 for (int i = 0; i < paths.Length && _recursive; i++)
-                    this.GetJavaScriptFilesRecursive(this.FixPath(paths[i], dir, dirPath), alScripts);				
+                    this.GetJavaScriptFilesRecursive(this.FixPath(paths[i], dir, dirPath), scripts);				
 			  }
             
         }
