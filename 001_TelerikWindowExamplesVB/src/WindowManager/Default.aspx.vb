@@ -58,9 +58,9 @@ Partial Public Class DefaultVB
 			
 			Dim localizationPath As String = Server.MapPath(Singleton.RadControlsDir & "/Window/Localization")
 			Dim langDirs() As String = System.IO.Directory.GetDirectories(localizationPath)
-			Dim dirs As String, langKey As String, langText As String
-			For Each dirs In langDirs
-				langKey = dirs.Substring(dirs.LastIndexOf(System.IO.Path.DirectorySeparatorChar)+1)
+			Dim langDir As String, langKey As String, langText As String
+			For Each langDir In langDirs
+				langKey = langDir.Substring(langDir.LastIndexOf(System.IO.Path.DirectorySeparatorChar)+1)
 				langText = GetLangName(langKey)
 				LanguageList.Items.Add(New ListItem(langText, langKey))
 			Next
