@@ -146,8 +146,7 @@ namespace Telerik.WebControls
 			// item down into that position.
 			for (int index = 0; index < itemCount; index++)
 			{
-				_ParentManager.Controls.Remove((Control)this.List[startIndex]);
-				this.List.RemoveAt(startIndex);
+				this.RemoveAt(startIndex);
 			}
 		}
 
